@@ -43,7 +43,7 @@ Module Encrypt
     Private Const CAPICOM_ENCODE_BINARY = 1
 
 
-    Public Function EncryptS(ByVal pw_ As String, src_data) As Object
+    Public Function EncryptS(ByVal pw_ As String, src_data As Object) As Object
 
 
         Dim wPw As String
@@ -98,7 +98,7 @@ L0:
 
     End Function
 
-    Public Function b(ByVal pw_ As String, src_data) As Object
+    Public Function b(ByVal pw_ As String, src_data As Object) As Object
 
 
         Dim wPw As String
@@ -155,7 +155,7 @@ L0:
         Exit Function
     End Function
 
-    Public Function DecriptS(ByVal pw_ As String, enc_data, Optional ByVal DefaultRet As Object = "") As Object
+    Public Function DecriptS(ByVal pw_ As String, enc_data As Object, Optional ByVal DefaultRet As Object = "") As Object
 
         Dim wPw As String
         wPw = pw_
@@ -213,7 +213,7 @@ L0:
 
     End Function
 
-    Public Function Decript(ByVal pw_ As String, enc_data, Optional ByVal DefaultRet As Object = "") As Object
+    Public Function Decript(ByVal pw_ As String, enc_data As Object, Optional ByVal DefaultRet As Object = "") As Object
 
         Dim wPw As String
         wPw = pw_

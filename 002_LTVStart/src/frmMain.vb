@@ -21,6 +21,8 @@ Public Class frmMain
             Me.Refresh()
             lblJob.Text = "Extracting Files ..."
             lblJob.Refresh()
+            ' Mono's WinForms puts the new text on screen only once its events are handled.
+            Application.DoEvents()
 
             If Not FileIO.FileSystem.DirectoryExists(PathInfo.g_MF_Path) Then
                 FileIO.FileSystem.CreateDirectory(PathInfo.g_MF_Path)
@@ -51,6 +53,8 @@ Public Class frmMain
     Private Sub frmMain_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         ' A positive result means a running viewer was found, so no second one starts.
         If WinInfo.ShowForeground("LiveTrimViewer", 1, Process.GetCurrentProcess().Id) > 0 Then
+            ' Mono's WinForms fails on a form that closes within Load while it is minimized.
+            Me.WindowState = FormWindowState.Normal
             Me.Close()
             Exit Sub
         End If
