@@ -1,15 +1,18 @@
 Imports Xunit
 
 Public Class StartTests
+    Private ReadOnly launchers As New List(Of Process)
+
     ''' <summary>Runs LTVStart.exe under mono with HOME at home, as a user starts it.</summary>
-    Private Shared Function StartLauncher(home As String, redirect As Boolean) As Process
+    Private Function StartLauncher(home As String, redirect As Boolean) As Process
         Dim psi As New ProcessStartInfo("mono", "LTVStart.exe one two") With {
             .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory,
             .UseShellExecute = False,
             .RedirectStandardOutput = redirect}
         psi.EnvironmentVariables("HOME") = home
         psi.EnvironmentVariables.Remove("XDG_DATA_HOME")
-        Return Process.Start(psi)
+        launchers.Add(Process.Start(psi))
+        Return launchers.Last()
     End Function
 
     ''' <summary>The viewers started from this home's copy, found by their command lines.</summary>
@@ -29,26 +32,24 @@ Public Class StartTests
         Dim home = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         Dim homePath = IO.Path.Combine(home, ".local", "share", "LTV", "LiveTrimViewer")
         Try
-            Using first = StartLauncher(home, True)
-                Dim line = first.StandardOutput.ReadLineAsync()
-                Assert.True(line.Wait(60000), "the viewer did not start")
-                Assert.Equal("/ST one two", line.Result)
-                Assert.True(first.WaitForExit(30000))
-            End Using
+            Dim first = StartLauncher(home, True)
+            Dim line = first.StandardOutput.ReadLineAsync()
+            Assert.True(line.Wait(60000), "the viewer did not start")
+            Assert.Equal("/ST one two", line.Result)
+            Assert.True(first.WaitForExit(30000))
             Assert.True(IO.File.Exists(IO.Path.Combine(homePath, "LiveTrimViewer.exe")))
             Assert.True(IO.File.Exists(IO.Path.Combine(homePath, "readme.txt")))
 
-            Using second = StartLauncher(home, False)
-                Assert.True(second.WaitForExit(30000))
-                Assert.Equal(0, second.ExitCode)
-            End Using
+            Dim second = StartLauncher(home, False)
+            Assert.True(second.WaitForExit(30000))
+            Assert.Equal(0, second.ExitCode)
             Assert.Single(Viewers(home))
         Finally
-            For Each viewer In Viewers(home)
-                viewer.Kill()
-                viewer.WaitForExit()
+            For Each started In launchers.Where(Function(p) Not p.HasExited).Concat(Viewers(home))
+                started.Kill()
+                started.WaitForExit()
             Next
-            IO.Directory.Delete(home, True)
+            If IO.Directory.Exists(home) Then IO.Directory.Delete(home, True)
         End Try
     End Sub
 End Class
