@@ -64,13 +64,12 @@ int GetWindowThreadProcessId(Window hWnd, int *lpdwProcessId)
 {
     XResClientIdSpec spec = { hWnd, XRES_CLIENT_ID_PID_MASK };
     XResClientIdValue *ids = NULL;
-    long count = 0, i;
+    long count = 0;
     int pid = 0;
 
     if (!begin()) return 0;
     if (XResQueryClientIds(dpy, 1, &spec, &count, &ids) == Success) {
-        for (i = 0; i < count; i++)
-            if (XResGetClientPid(&ids[i]) > 0) pid = XResGetClientPid(&ids[i]);
+        if (count > 0 && XResGetClientPid(&ids[0]) > 0) pid = XResGetClientPid(&ids[0]);
         XResClientIdsDestroy(count, ids);
     }
     end();
