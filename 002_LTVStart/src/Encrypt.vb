@@ -134,7 +134,7 @@ L0:
         ERncData.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_AES
 
         ' パスワードを設定する
-        ERncData.SetSecret(cstKEY)
+        ERncData.SetSecret(wPw)
 
         ' 内容を設定する
         ERncData.content = wEncStr
@@ -243,7 +243,7 @@ L0:
         ERncData.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
 
         wEncStr = enc_data
-        ERncData.SetSecret(cstKEY)
+        ERncData.SetSecret(wPw)
         ERncData.Decrypt(wEncStr)
         results = ERncData.content
 

@@ -7,6 +7,11 @@ Public Class EncryptTests
         Assert.NotEqual("text to hide", encrypted)
         Assert.Equal("text to hide", Encrypt.DecriptS("pass", encrypted))
         Assert.Equal("text to hide", Encrypt.Decript("", Encrypt.b("", "text to hide")))
+        Dim withPassword As New EncryptedData
+        withPassword.SetSecret("pass")
+        withPassword.Decrypt(Encrypt.b("pass", "text to hide"))
+        Assert.Equal("text to hide", withPassword.Content)
+        Assert.Equal("text to hide", Encrypt.Decript("pass", Encrypt.b("pass", "text to hide")))
         Assert.Equal("", Encrypt.EncryptS("pass", ""))
     End Sub
 
