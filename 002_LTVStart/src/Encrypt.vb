@@ -98,7 +98,7 @@ L0:
 
     End Function
 
-    Public Function b(ByVal pw_ As String, src_data As Object) As Object
+    Public Function Encrypt(ByVal pw_ As String, src_data As Object) As Object
 
 
         Dim wPw As String
@@ -111,7 +111,7 @@ L0:
         On Error GoTo L0
 
         If src_data = "" Then
-            b = ""
+            Encrypt = ""
             Exit Function
         End If
 
@@ -140,7 +140,7 @@ L0:
         ERncData.content = wEncStr
 
         ' 暗号化をする
-        b = ERncData.Encrypt
+        Encrypt = ERncData.Encrypt
 
         ' オブジェクトを破棄する
         ERncData = Nothing
@@ -151,7 +151,7 @@ L0:
         ' エラーメッセージを表示する
         MsgBox("アプリケーションエラー：002", vbCritical)
 
-        b = wPw
+        Encrypt = wPw
         Exit Function
     End Function
 

@@ -6,12 +6,12 @@ Public Class EncryptTests
         Dim encrypted = Encrypt.EncryptS("pass", "text to hide")
         Assert.NotEqual("text to hide", encrypted)
         Assert.Equal("text to hide", Encrypt.DecriptS("pass", encrypted))
-        Assert.Equal("text to hide", Encrypt.Decript("", Encrypt.b("", "text to hide")))
+        Assert.Equal("text to hide", Encrypt.Decript("", Encrypt.Encrypt("", "text to hide")))
         Dim withPassword As New EncryptedData
         withPassword.SetSecret("pass")
-        withPassword.Decrypt(Encrypt.b("pass", "text to hide"))
+        withPassword.Decrypt(Encrypt.Encrypt("pass", "text to hide"))
         Assert.Equal("text to hide", withPassword.Content)
-        Assert.Equal("text to hide", Encrypt.Decript("pass", Encrypt.b("pass", "text to hide")))
+        Assert.Equal("text to hide", Encrypt.Decript("pass", Encrypt.Encrypt("pass", "text to hide")))
         Assert.Equal("", Encrypt.EncryptS("pass", ""))
     End Sub
 
