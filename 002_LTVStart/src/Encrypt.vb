@@ -48,7 +48,7 @@ Module Encrypt
 
         Dim wPw As String
         Dim wEncStr As Object
-        Dim ERncData As Object
+        Dim EncObj As Object
 
         wPw = pw_
         On Error GoTo L0
@@ -59,32 +59,32 @@ Module Encrypt
         End If
 
         ' 暗号化
-        ERncData = CreateObject("CAPICOM.EncryptedData")
+        EncObj = CreateObject("CAPICOM.EncryptedData")
 
         ' アルゴリズムを指定する
-        ERncData.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_3DES
+        EncObj.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_3DES
 
         ' キー長を設定する
-        ERncData.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
+        EncObj.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
 
         ' キーとなるパスワードを設定する
-        ERncData.SetSecret(wPw)
+        EncObj.SetSecret(wPw)
 
         ' 内容に文字列を設定する
-        ERncData.content = src_data
+        EncObj.content = src_data
 
-        wEncStr = ERncData.Encrypt
+        wEncStr = EncObj.Encrypt
         ' アルゴリズムを指定する
-        ERncData.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
-        ERncData.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_AES
+        EncObj.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
+        EncObj.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_AES
 
-        ERncData.SetSecret(cstKEY)
+        EncObj.SetSecret(cstKEY)
 
-        ERncData.content = wEncStr
-        EncryptS = ERncData.Encrypt
+        EncObj.content = wEncStr
+        EncryptS = EncObj.Encrypt
 
         ' オブジェクトを破棄する
-        ERncData = Nothing
+        EncObj = Nothing
 
         Exit Function
 
@@ -104,7 +104,7 @@ L0:
         Dim wPw As String
         wPw = pw_
         Dim wEncStr As Object
-        Dim ERncData As Object
+        Dim EncObj As Object
         Dim caStr As String
         Dim pStr() As String
 
@@ -123,27 +123,27 @@ L0:
         End If
 
         ' 暗号化
-        ERncData = CreateObject("CAPICOM.EncryptedData")
+        EncObj = CreateObject("CAPICOM.EncryptedData")
 
         wEncStr = src_data
 
         ' キー長を設定する
-        ERncData.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
+        EncObj.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
 
         ' 暗号方式を設定する
-        ERncData.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_AES
+        EncObj.Algorithm.Name = CAPICOM_ENCRYPTION_ALGORITHM_AES
 
         ' パスワードを設定する
-        ERncData.SetSecret(wPw)
+        EncObj.SetSecret(wPw)
 
         ' 内容を設定する
-        ERncData.content = wEncStr
+        EncObj.content = wEncStr
 
         ' 暗号化をする
-        Encrypt = ERncData.Encrypt
+        Encrypt = EncObj.Encrypt
 
         ' オブジェクトを破棄する
-        ERncData = Nothing
+        EncObj = Nothing
         Exit Function
 
 L0:
@@ -161,7 +161,7 @@ L0:
         wPw = pw_
 
         Dim wEncStr As Object
-        Dim ERncData As Object
+        Dim EncObj As Object
         Dim results As Object
 
         On Error GoTo L0
@@ -185,22 +185,22 @@ L0:
             Exit Function
         End If
 
-        ERncData = CreateObject("CAPICOM.EncryptedData")
+        EncObj = CreateObject("CAPICOM.EncryptedData")
 
         ' キー長を設定する
-        ERncData.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
-        ERncData.SetSecret(cstKEY)
+        EncObj.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
+        EncObj.SetSecret(cstKEY)
 
-        ERncData.Decrypt(enc_data)
-        wEncStr = ERncData.content
+        EncObj.Decrypt(enc_data)
+        wEncStr = EncObj.content
 
         ' パスワードを設定する
-        ERncData.SetSecret(wPw)
-        ERncData.Decrypt(wEncStr)
-        results = ERncData.content
+        EncObj.SetSecret(wPw)
+        EncObj.Decrypt(wEncStr)
+        results = EncObj.content
 
         ' オブジェクトを破棄する
-        ERncData = Nothing
+        EncObj = Nothing
         DecriptS = results
         Exit Function
 
@@ -219,7 +219,7 @@ L0:
         wPw = pw_
 
         Dim wEncStr As Object
-        Dim ERncData As Object
+        Dim EncObj As Object
         Dim results As Object
         Dim caStr As String
         Dim pStr() As String
@@ -237,18 +237,18 @@ L0:
             wPw = String.Concat(pStr)
         End If
 
-        ERncData = CreateObject("CAPICOM.EncryptedData")
+        EncObj = CreateObject("CAPICOM.EncryptedData")
 
         ' キー長を設定する
-        ERncData.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
+        EncObj.Algorithm.KeyLength = CAPICOM_ENCRYPTION_KEY_LENGTH_MAXIMUM
 
         wEncStr = enc_data
-        ERncData.SetSecret(wPw)
-        ERncData.Decrypt(wEncStr)
-        results = ERncData.content
+        EncObj.SetSecret(wPw)
+        EncObj.Decrypt(wEncStr)
+        results = EncObj.content
 
         ' オブジェクトを破棄する
-        ERncData = Nothing
+        EncObj = Nothing
         Decript = results
         Exit Function
 
