@@ -262,7 +262,7 @@ L0:
     End Function
 
 
-    Public Function EncHSA1(ByVal strText As String) As String
+    Public Function EncSHA1(ByVal strText As String) As String
 
         ' SHA1  ハッシュアルゴリズム　読込
 
@@ -282,7 +282,7 @@ L0:
             wStr = ""
             'ハッシュ化オブジェクトの破棄
             HshObj = Nothing
-            EncHSA1 = wStr
+            EncSHA1 = wStr
             Exit Function
         End If
 
@@ -295,7 +295,7 @@ L0:
             wStr = ""
             'ハッシュ化オブジェクトの破棄
             HshObj = Nothing
-            EncHSA1 = wStr
+            EncSHA1 = wStr
             Exit Function
         End If
 
@@ -303,12 +303,12 @@ L0:
 
         'ハッシュ化オブジェクトの破棄
         HshObj = Nothing
-        EncHSA1 = wStr
+        EncSHA1 = wStr
         Exit Function
 
     End Function
 
-    Public Function EncHSA1_byte(ByVal bytData() As Byte) As String
+    Public Function EncSHA1_byte(ByVal bytData() As Byte) As String
 
         'SHA1  ハッシュアルゴリズム　読込
 
@@ -333,7 +333,7 @@ L0:
             wStr = ""
             'ハッシュ化オブジェクトの破棄
             HshObj = Nothing
-            EncHSA1_byte = wStr
+            EncSHA1_byte = wStr
             Exit Function
         End If
 
@@ -346,7 +346,7 @@ L0:
             wStr = ""
             'ハッシュ化オブジェクトの破棄
             HshObj = Nothing
-            EncHSA1_byte = wStr
+            EncSHA1_byte = wStr
             Exit Function
         End If
 
@@ -355,7 +355,7 @@ L0:
         'ハッシュ化オブジェクトの破棄
         HshObj = Nothing
 
-        EncHSA1_byte = wStr
+        EncSHA1_byte = wStr
         Exit Function
 
 

@@ -16,11 +16,11 @@ Public Class EncryptTests
     End Sub
 
     <Fact>
-    Public Sub EncHSA1GivesASha1InHexadecimal()
-        Dim hash = Encrypt.EncHSA1("text")
+    Public Sub EncSHA1GivesASha1InHexadecimal()
+        Dim hash = Encrypt.EncSHA1("text")
         Assert.Matches("^[0-9A-F]{40}$", hash)
-        Assert.NotEqual(hash, Encrypt.EncHSA1("other text"))
-        Assert.Matches("^[0-9A-F]{40}$", Encrypt.EncHSA1_byte({1, 2, 3}))
+        Assert.NotEqual(hash, Encrypt.EncSHA1("other text"))
+        Assert.Matches("^[0-9A-F]{40}$", Encrypt.EncSHA1_byte({1, 2, 3}))
     End Sub
 End Class
 
