@@ -109,16 +109,16 @@ namespace LTV_Uninst
 		   switch(itmpC[1] % 3)
 		   {
 			   case 0 : 
-				   sRet = cc(strSer, itmpC[1], itmpE[0]) + cc(strPassWd, itmpD[0], itmpD[2]) + cc(strPassWd, itmpD[3], itmpD[3]) + cc(strSer, itmpC[3], itmpC[2]);
-				   sRet = cc(strSer, itmpF[0], itmpC[0]) + sRet + cc(strPassWd, itmpE[3], itmpF[0]) + cc(strSer, itmpD[2], itmpD[3]) + cc(strSer, itmpC[1], itmpD[1]) + cc(strPassWd, itmpD[3], itmpE[2]) + cc(strPassWd, itmpD[2], itmpC[0]) + cc(strPassWd, itmpC[2], itmpE[3]) + cc(strSer, itmpC[3], itmpE[3]) + cc(strSer, itmpE[2], itmpC[1]) + cc(strSer, itmpF[1], itmpF[3]);
+				   sRet = ShiftChar(strSer, itmpC[1], itmpE[0]) + ShiftChar(strPassWd, itmpD[0], itmpD[2]) + ShiftChar(strPassWd, itmpD[3], itmpD[3]) + ShiftChar(strSer, itmpC[3], itmpC[2]);
+				   sRet = ShiftChar(strSer, itmpF[0], itmpC[0]) + sRet + ShiftChar(strPassWd, itmpE[3], itmpF[0]) + ShiftChar(strSer, itmpD[2], itmpD[3]) + ShiftChar(strSer, itmpC[1], itmpD[1]) + ShiftChar(strPassWd, itmpD[3], itmpE[2]) + ShiftChar(strPassWd, itmpD[2], itmpC[0]) + ShiftChar(strPassWd, itmpC[2], itmpE[3]) + ShiftChar(strSer, itmpC[3], itmpE[3]) + ShiftChar(strSer, itmpE[2], itmpC[1]) + ShiftChar(strSer, itmpF[1], itmpF[3]);
 				   break;
 			   case 1 : 
-				   sRet = cc(strSer, itmpC[2], itmpE[0]) + cc(strPassWd, itmpC[0], itmpD[2]) + cc(strPassWd, itmpD[3], itmpD[3]) + cc(strSer, itmpC[3], itmpC[2]);
-				   sRet = cc(strSer, itmpF[0], itmpC[0]) + cc(strPassWd, itmpD[3], itmpF[0]) + cc(strSer, itmpD[2], itmpD[1]) + sRet + cc(strSer, itmpC[1], itmpD[1]) + cc(strPassWd, itmpD[2], itmpE[3]) + cc(strSer, itmpC[3], itmpE[3]) + cc(strSer, itmpE[2], itmpC[1]) + cc(strPassWd, itmpD[3], itmpE[2]) + cc(strPassWd, itmpD[1], itmpC[0]);
+				   sRet = ShiftChar(strSer, itmpC[2], itmpE[0]) + ShiftChar(strPassWd, itmpC[0], itmpD[2]) + ShiftChar(strPassWd, itmpD[3], itmpD[3]) + ShiftChar(strSer, itmpC[3], itmpC[2]);
+				   sRet = ShiftChar(strSer, itmpF[0], itmpC[0]) + ShiftChar(strPassWd, itmpD[3], itmpF[0]) + ShiftChar(strSer, itmpD[2], itmpD[1]) + sRet + ShiftChar(strSer, itmpC[1], itmpD[1]) + ShiftChar(strPassWd, itmpD[2], itmpE[3]) + ShiftChar(strSer, itmpC[3], itmpE[3]) + ShiftChar(strSer, itmpE[2], itmpC[1]) + ShiftChar(strPassWd, itmpD[3], itmpE[2]) + ShiftChar(strPassWd, itmpD[1], itmpC[0]);
 				   break;
 			   case 2 : 
-				   sRet = cc(strSer, itmpC[1], itmpE[0]) + cc(strPassWd, itmpC[0], itmpD[2]) + cc(strPassWd, itmpE[3], itmpD[3]) + cc(strSer, itmpC[3], itmpC[2]);
-				   sRet = cc(strPassWd, itmpC[3], itmpF[0]) + cc(strSer, itmpF[3], itmpC[3]) + cc(strSer, itmpF[2], itmpD[3]) + cc(strSer, itmpC[1], itmpD[1]) + cc(strPassWd, itmpD[3], itmpC[3]) + cc(strPassWd, itmpC[1], itmpC[2]) + sRet + cc(strPassWd, itmpD[2], itmpE[3]) + cc(strSer, itmpC[3], itmpE[0]);
+				   sRet = ShiftChar(strSer, itmpC[1], itmpE[0]) + ShiftChar(strPassWd, itmpC[0], itmpD[2]) + ShiftChar(strPassWd, itmpE[3], itmpD[3]) + ShiftChar(strSer, itmpC[3], itmpC[2]);
+				   sRet = ShiftChar(strPassWd, itmpC[3], itmpF[0]) + ShiftChar(strSer, itmpF[3], itmpC[3]) + ShiftChar(strSer, itmpF[2], itmpD[3]) + ShiftChar(strSer, itmpC[1], itmpD[1]) + ShiftChar(strPassWd, itmpD[3], itmpC[3]) + ShiftChar(strPassWd, itmpC[1], itmpC[2]) + sRet + ShiftChar(strPassWd, itmpD[2], itmpE[3]) + ShiftChar(strSer, itmpC[3], itmpE[0]);
 				   break;
 			   default: 
 				   sRet = "";
@@ -134,17 +134,17 @@ namespace LTV_Uninst
 		//　　　暗号化したパスワードを返す
 		//
 		//引数： strCode        パスワード
-		//        c            作成場所
-		//        ii           コード
+		//        nPos         作成場所
+		//        nShift       コード
 		//
 		//戻り値： String            変換後のデータ
 		//
 		//*******************************
 		//        
-		public static string cc(string strCode, int c, int ii)
+		public static string ShiftChar(string strCode, int nPos, int nShift)
 		{
 			
-			// cc never throws to the caller: any failure, such as a position past the end of
+			// ShiftChar never throws to the caller: any failure, such as a position past the end of
 			// strCode, yields "l".
 			Information.Err().Clear();
 			int c1, c2;
@@ -154,10 +154,10 @@ namespace LTV_Uninst
 			{
 				// Mid returns an empty string when c exceeds the length, Asc then throws and the
 				// catch supplies "l".
-				c1 = Strings.Asc(Strings.Mid(strCode, c, 1));
-				c2 = c1 + ii;
+				c1 = Strings.Asc(Strings.Mid(strCode, nPos, 1));
+				c2 = c1 + nShift;
 				
-				// Shifts the character up by ii, e.g. 'a' (0x61) with ii = 3 gives 'd'; if that
+				// Shifts the character up by nShift, e.g. 'a' (0x61) with nShift = 3 gives 'd'; if that
 				// leaves 0-9 or A-z it tries shifting down instead.
 				if(((0x30 <= c2) && (c2 <= 0x39)) || ((0x41 <= c2) && (c2 <= 0x7a)))
 				{
@@ -166,7 +166,7 @@ namespace LTV_Uninst
 				}
 				else
 				{
-					c2 = c1 - ii;
+					c2 = c1 - nShift;
 					if(((0x30 <= c2) && (c2 <= 0x39)) || ((0x41 <= c2) && (c2 <= 0x7a)))
 					{
 						sRet = Strings.Chr(c2).ToString();

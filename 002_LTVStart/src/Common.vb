@@ -79,36 +79,36 @@ Module Common
         ' changes the result for the same inputs.
         Select Case i(1) Mod 3
             Case 0
-                strEncode = cc(strSer, i(1), Lock2(0)) + cc(strPassWd, Lock1(0), Lock1(2)) + cc(strPassWd, Lock1(3), Lock1(3)) + cc(strSer, i(3), i(2))
-                EncPassWd = cc(strSer, Key1(0), i(0)) + strEncode + cc(strPassWd, Lock2(3), Key1(0)) + cc(strSer, Lock1(2), Lock1(3)) + cc(strSer, i(1), Lock1(1)) + cc(strPassWd, Lock1(3), Lock2(2)) + cc(strPassWd, Lock1(2), i(0)) + cc(strPassWd, i(2), Lock2(3)) + cc(strSer, i(3), Lock2(3)) + cc(strSer, Lock2(2), i(1)) + cc(strSer, Key1(1), Key1(3))
+                strEncode = ShiftChar(strSer, i(1), Lock2(0)) + ShiftChar(strPassWd, Lock1(0), Lock1(2)) + ShiftChar(strPassWd, Lock1(3), Lock1(3)) + ShiftChar(strSer, i(3), i(2))
+                EncPassWd = ShiftChar(strSer, Key1(0), i(0)) + strEncode + ShiftChar(strPassWd, Lock2(3), Key1(0)) + ShiftChar(strSer, Lock1(2), Lock1(3)) + ShiftChar(strSer, i(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(3), Lock2(2)) + ShiftChar(strPassWd, Lock1(2), i(0)) + ShiftChar(strPassWd, i(2), Lock2(3)) + ShiftChar(strSer, i(3), Lock2(3)) + ShiftChar(strSer, Lock2(2), i(1)) + ShiftChar(strSer, Key1(1), Key1(3))
             Case 1
-                strEncode = cc(strSer, i(2), Lock2(0)) + cc(strPassWd, i(0), Lock1(2)) + cc(strPassWd, Lock1(3), Lock1(3)) + cc(strSer, i(3), i(2))
-                EncPassWd = cc(strSer, Key1(0), i(0)) + cc(strPassWd, Lock1(3), Key1(0)) + cc(strSer, Lock1(2), Lock1(1)) + strEncode + cc(strSer, i(1), Lock1(1)) + cc(strPassWd, Lock1(2), Lock2(3)) + cc(strSer, i(3), Lock2(3)) + cc(strSer, Lock2(2), i(1)) + cc(strPassWd, Lock1(3), Lock2(2)) + cc(strPassWd, Lock1(1), i(0))
+                strEncode = ShiftChar(strSer, i(2), Lock2(0)) + ShiftChar(strPassWd, i(0), Lock1(2)) + ShiftChar(strPassWd, Lock1(3), Lock1(3)) + ShiftChar(strSer, i(3), i(2))
+                EncPassWd = ShiftChar(strSer, Key1(0), i(0)) + ShiftChar(strPassWd, Lock1(3), Key1(0)) + ShiftChar(strSer, Lock1(2), Lock1(1)) + strEncode + ShiftChar(strSer, i(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(2), Lock2(3)) + ShiftChar(strSer, i(3), Lock2(3)) + ShiftChar(strSer, Lock2(2), i(1)) + ShiftChar(strPassWd, Lock1(3), Lock2(2)) + ShiftChar(strPassWd, Lock1(1), i(0))
             Case 2
-                strEncode = cc(strSer, i(1), Lock2(0)) + cc(strPassWd, i(0), Lock1(2)) + cc(strPassWd, Lock2(3), Lock1(3)) + cc(strSer, i(3), i(2))
-                EncPassWd = cc(strPassWd, i(3), Key1(0)) + cc(strSer, Key1(3), i(3)) + cc(strSer, Key1(2), Lock1(3)) + cc(strSer, i(1), Lock1(1)) + cc(strPassWd, Lock1(3), i(3)) + cc(strPassWd, i(1), i(2)) + strEncode + cc(strPassWd, Lock1(2), Lock2(3)) + cc(strSer, i(3), Lock2(0))
+                strEncode = ShiftChar(strSer, i(1), Lock2(0)) + ShiftChar(strPassWd, i(0), Lock1(2)) + ShiftChar(strPassWd, Lock2(3), Lock1(3)) + ShiftChar(strSer, i(3), i(2))
+                EncPassWd = ShiftChar(strPassWd, i(3), Key1(0)) + ShiftChar(strSer, Key1(3), i(3)) + ShiftChar(strSer, Key1(2), Lock1(3)) + ShiftChar(strSer, i(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(3), i(3)) + ShiftChar(strPassWd, i(1), i(2)) + strEncode + ShiftChar(strPassWd, Lock1(2), Lock2(3)) + ShiftChar(strSer, i(3), Lock2(0))
             Case Else
                 EncPassWd = ""
                 Exit Function
         End Select
     End Function
     ''' <summary>
-    ''' Shifts the character at 1-based position c up by ii. If that leaves 0-9 and A-z, it shifts
-    ''' down instead. For example, "z" with ii 3 gives "w". A position past the end, or a result
-    ''' among [ \ ] ^ _ `, yields "l".
+    ''' Shifts the character at 1-based position nPos up by nShift. If that leaves 0-9 and A-z, it
+    ''' shifts down instead. For example, "z" with nShift 3 gives "w". A position past the end, or a
+    ''' result among [ \ ] ^ _ `, yields "l".
     ''' </summary>
-    Function cc(strCode As String, c As Integer, ii As Integer) As String
-        On Error GoTo retcc
+    Function ShiftChar(strCode As String, nPos As Integer, nShift As Integer) As String
+        On Error GoTo retShiftChar
         Dim a As Integer, b As Integer
         Dim NewStr As String
 
-        a = Asc(Mid$(strCode, c, 1))
+        a = Asc(Mid$(strCode, nPos, 1))
 
-        b = a + ii
+        b = a + nShift
         If (b >= 48 And b <= 57) Or (b >= 65 And b <= 122) Then
             NewStr = Chr(b)
         Else
-            b = a - ii
+            b = a - nShift
             If (b >= 48 And b <= 57) Or (b >= 65 And b <= 122) Then
                 NewStr = Chr(b)
             Else
@@ -118,10 +118,10 @@ Module Common
 
         End If
         If (NewStr >= "0" And NewStr <= "9") Or (NewStr >= "A" And NewStr <= "Z") Or (NewStr >= "a" And NewStr <= "z") Then
-            cc = NewStr
+            ShiftChar = NewStr
             Exit Function
         End If
-retcc:
-        cc = "l"
+retShiftChar:
+        ShiftChar = "l"
     End Function
 End Module

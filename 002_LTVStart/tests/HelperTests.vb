@@ -35,7 +35,7 @@ End Class
 
 Public Class CommonTests
     ' Worked out by hand: the serial's digits give i = 9, 13, 3, 12, so i(1) Mod 3 = 1, and
-    ' pieces such as cc(serial, 12, 9) on "1" fall back to "52".
+    ' pieces such as ShiftChar(serial, 12, 9) on "1" fall back to "52".
     Public Const Serial As String = "3A7F0C92B5E1D4068C2B"
     Public Const Expected As String = "52q958lg4Fp5254fn"
 
