@@ -78,10 +78,10 @@ namespace LTV_Uninst
 		{
 									   
 			// Each array holds four values taken from hex digits of the serial, one per loop pass.
-			int[] itmpC = new int [4];
-			int[] itmpD = new int [4];
-			int[] itmpE = new int [4];
-			int[] itmpF = new int [4];
+			int[] Index1 = new int [4];
+			int[] Lock1 = new int [4];
+			int[] Lock2 = new int [4];
+			int[] Key1 = new int [4];
 			string sRet;
 			
 			// Every serial position read below lies within the first 20 characters, so shorter
@@ -96,29 +96,29 @@ namespace LTV_Uninst
 			for(i = 0; i <= 3; i++)
 			{
 				// Each hex digit becomes 1 to 16, e.g. serial digit '7' at position 17 gives
-				// itmpC[0] = 8; a non-hex character throws here.
-				itmpC[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 17 + i, 1)) + 1;
-				// itmpD is always 1, 2 or 3: the sum of two parities plus one.
-				itmpD[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 1 + i, 1)) % 2 + itmpC[i] % 2 + 1;
-				itmpE[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 3 + i, 1)) + 1;
-				itmpF[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 9 + i, 1)) + 1;
+				// Index1[0] = 8; a non-hex character throws here.
+				Index1[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 17 + i, 1)) + 1;
+				// Lock1 is always 1, 2 or 3: the sum of two parities plus one.
+				Lock1[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 1 + i, 1)) % 2 + Index1[i] % 2 + 1;
+				Lock2[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 3 + i, 1)) + 1;
+				Key1[i] = Conversions.ToInteger("&H" + Strings.Mid(strSer, 9 + i, 1)) + 1;
 			}
 			
-		   // itmpC[1] ranges 1 to 16, so the remainder is always 0, 1 or 2 and the default branch
+		   // Index1[1] ranges 1 to 16, so the remainder is always 0, 1 or 2 and the default branch
 		   // never runs.
-		   switch(itmpC[1] % 3)
+		   switch(Index1[1] % 3)
 		   {
 			   case 0 : 
-				   sRet = ShiftChar(strSer, itmpC[1], itmpE[0]) + ShiftChar(strPassWd, itmpD[0], itmpD[2]) + ShiftChar(strPassWd, itmpD[3], itmpD[3]) + ShiftChar(strSer, itmpC[3], itmpC[2]);
-				   sRet = ShiftChar(strSer, itmpF[0], itmpC[0]) + sRet + ShiftChar(strPassWd, itmpE[3], itmpF[0]) + ShiftChar(strSer, itmpD[2], itmpD[3]) + ShiftChar(strSer, itmpC[1], itmpD[1]) + ShiftChar(strPassWd, itmpD[3], itmpE[2]) + ShiftChar(strPassWd, itmpD[2], itmpC[0]) + ShiftChar(strPassWd, itmpC[2], itmpE[3]) + ShiftChar(strSer, itmpC[3], itmpE[3]) + ShiftChar(strSer, itmpE[2], itmpC[1]) + ShiftChar(strSer, itmpF[1], itmpF[3]);
+				   sRet = ShiftChar(strSer, Index1[1], Lock2[0]) + ShiftChar(strPassWd, Lock1[0], Lock1[2]) + ShiftChar(strPassWd, Lock1[3], Lock1[3]) + ShiftChar(strSer, Index1[3], Index1[2]);
+				   sRet = ShiftChar(strSer, Key1[0], Index1[0]) + sRet + ShiftChar(strPassWd, Lock2[3], Key1[0]) + ShiftChar(strSer, Lock1[2], Lock1[3]) + ShiftChar(strSer, Index1[1], Lock1[1]) + ShiftChar(strPassWd, Lock1[3], Lock2[2]) + ShiftChar(strPassWd, Lock1[2], Index1[0]) + ShiftChar(strPassWd, Index1[2], Lock2[3]) + ShiftChar(strSer, Index1[3], Lock2[3]) + ShiftChar(strSer, Lock2[2], Index1[1]) + ShiftChar(strSer, Key1[1], Key1[3]);
 				   break;
 			   case 1 : 
-				   sRet = ShiftChar(strSer, itmpC[2], itmpE[0]) + ShiftChar(strPassWd, itmpC[0], itmpD[2]) + ShiftChar(strPassWd, itmpD[3], itmpD[3]) + ShiftChar(strSer, itmpC[3], itmpC[2]);
-				   sRet = ShiftChar(strSer, itmpF[0], itmpC[0]) + ShiftChar(strPassWd, itmpD[3], itmpF[0]) + ShiftChar(strSer, itmpD[2], itmpD[1]) + sRet + ShiftChar(strSer, itmpC[1], itmpD[1]) + ShiftChar(strPassWd, itmpD[2], itmpE[3]) + ShiftChar(strSer, itmpC[3], itmpE[3]) + ShiftChar(strSer, itmpE[2], itmpC[1]) + ShiftChar(strPassWd, itmpD[3], itmpE[2]) + ShiftChar(strPassWd, itmpD[1], itmpC[0]);
+				   sRet = ShiftChar(strSer, Index1[2], Lock2[0]) + ShiftChar(strPassWd, Index1[0], Lock1[2]) + ShiftChar(strPassWd, Lock1[3], Lock1[3]) + ShiftChar(strSer, Index1[3], Index1[2]);
+				   sRet = ShiftChar(strSer, Key1[0], Index1[0]) + ShiftChar(strPassWd, Lock1[3], Key1[0]) + ShiftChar(strSer, Lock1[2], Lock1[1]) + sRet + ShiftChar(strSer, Index1[1], Lock1[1]) + ShiftChar(strPassWd, Lock1[2], Lock2[3]) + ShiftChar(strSer, Index1[3], Lock2[3]) + ShiftChar(strSer, Lock2[2], Index1[1]) + ShiftChar(strPassWd, Lock1[3], Lock2[2]) + ShiftChar(strPassWd, Lock1[1], Index1[0]);
 				   break;
 			   case 2 : 
-				   sRet = ShiftChar(strSer, itmpC[1], itmpE[0]) + ShiftChar(strPassWd, itmpC[0], itmpD[2]) + ShiftChar(strPassWd, itmpE[3], itmpD[3]) + ShiftChar(strSer, itmpC[3], itmpC[2]);
-				   sRet = ShiftChar(strPassWd, itmpC[3], itmpF[0]) + ShiftChar(strSer, itmpF[3], itmpC[3]) + ShiftChar(strSer, itmpF[2], itmpD[3]) + ShiftChar(strSer, itmpC[1], itmpD[1]) + ShiftChar(strPassWd, itmpD[3], itmpC[3]) + ShiftChar(strPassWd, itmpC[1], itmpC[2]) + sRet + ShiftChar(strPassWd, itmpD[2], itmpE[3]) + ShiftChar(strSer, itmpC[3], itmpE[0]);
+				   sRet = ShiftChar(strSer, Index1[1], Lock2[0]) + ShiftChar(strPassWd, Index1[0], Lock1[2]) + ShiftChar(strPassWd, Lock2[3], Lock1[3]) + ShiftChar(strSer, Index1[3], Index1[2]);
+				   sRet = ShiftChar(strPassWd, Index1[3], Key1[0]) + ShiftChar(strSer, Key1[3], Index1[3]) + ShiftChar(strSer, Key1[2], Lock1[3]) + ShiftChar(strSer, Index1[1], Lock1[1]) + ShiftChar(strPassWd, Lock1[3], Index1[3]) + ShiftChar(strPassWd, Index1[1], Index1[2]) + sRet + ShiftChar(strPassWd, Lock1[2], Lock2[3]) + ShiftChar(strSer, Index1[3], Lock2[0]);
 				   break;
 			   default: 
 				   sRet = "";

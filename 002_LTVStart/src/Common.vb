@@ -58,7 +58,7 @@ Module Common
     ''' a shorter password gives "l" for each piece that reads past its end.
     ''' </summary>
     Public Function EncPassWd(strPassWd As String, strSer As String) As String
-        Dim i(3) As Integer, Lock1(3) As Integer, Lock2(3) As Integer, Key1(3) As Integer
+        Dim Index1(3) As Integer, Lock1(3) As Integer, Lock2(3) As Integer, Key1(3) As Integer
         Dim strEncode As String
 
         If Len(strSer) < 20 Then
@@ -67,26 +67,26 @@ Module Common
         End If
 
         For n = 0 To 3
-            i(n) = CInt("&H" & Mid$(strSer, 17 + n, 1)) + 1
-            ' Lock1 always lies in 1 to 3, while i, Lock2 and Key1 lie in 1 to 16. For example,
-            ' "F" at position 17 gives i(0) = 16.
-            Lock1(n) = i(n) Mod 2 + CInt("&H" & Mid$(strSer, 1 + n, 1)) Mod 2 + 1
+            Index1(n) = CInt("&H" & Mid$(strSer, 17 + n, 1)) + 1
+            ' Lock1 always lies in 1 to 3, while Index1, Lock2 and Key1 lie in 1 to 16. For
+            ' example, "F" at position 17 gives Index1(0) = 16.
+            Lock1(n) = Index1(n) Mod 2 + CInt("&H" & Mid$(strSer, 1 + n, 1)) Mod 2 + 1
             Lock2(n) = CInt("&H" & Mid$(strSer, 3 + n, 1)) + 1
             Key1(n) = CInt("&H" & Mid$(strSer, 9 + n, 1)) + 1
         Next
 
         ' The branch sets the layout of the output: 14, 13 or 12 pieces. Reordering any piece
         ' changes the result for the same inputs.
-        Select Case i(1) Mod 3
+        Select Case Index1(1) Mod 3
             Case 0
-                strEncode = ShiftChar(strSer, i(1), Lock2(0)) + ShiftChar(strPassWd, Lock1(0), Lock1(2)) + ShiftChar(strPassWd, Lock1(3), Lock1(3)) + ShiftChar(strSer, i(3), i(2))
-                EncPassWd = ShiftChar(strSer, Key1(0), i(0)) + strEncode + ShiftChar(strPassWd, Lock2(3), Key1(0)) + ShiftChar(strSer, Lock1(2), Lock1(3)) + ShiftChar(strSer, i(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(3), Lock2(2)) + ShiftChar(strPassWd, Lock1(2), i(0)) + ShiftChar(strPassWd, i(2), Lock2(3)) + ShiftChar(strSer, i(3), Lock2(3)) + ShiftChar(strSer, Lock2(2), i(1)) + ShiftChar(strSer, Key1(1), Key1(3))
+                strEncode = ShiftChar(strSer, Index1(1), Lock2(0)) + ShiftChar(strPassWd, Lock1(0), Lock1(2)) + ShiftChar(strPassWd, Lock1(3), Lock1(3)) + ShiftChar(strSer, Index1(3), Index1(2))
+                EncPassWd = ShiftChar(strSer, Key1(0), Index1(0)) + strEncode + ShiftChar(strPassWd, Lock2(3), Key1(0)) + ShiftChar(strSer, Lock1(2), Lock1(3)) + ShiftChar(strSer, Index1(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(3), Lock2(2)) + ShiftChar(strPassWd, Lock1(2), Index1(0)) + ShiftChar(strPassWd, Index1(2), Lock2(3)) + ShiftChar(strSer, Index1(3), Lock2(3)) + ShiftChar(strSer, Lock2(2), Index1(1)) + ShiftChar(strSer, Key1(1), Key1(3))
             Case 1
-                strEncode = ShiftChar(strSer, i(2), Lock2(0)) + ShiftChar(strPassWd, i(0), Lock1(2)) + ShiftChar(strPassWd, Lock1(3), Lock1(3)) + ShiftChar(strSer, i(3), i(2))
-                EncPassWd = ShiftChar(strSer, Key1(0), i(0)) + ShiftChar(strPassWd, Lock1(3), Key1(0)) + ShiftChar(strSer, Lock1(2), Lock1(1)) + strEncode + ShiftChar(strSer, i(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(2), Lock2(3)) + ShiftChar(strSer, i(3), Lock2(3)) + ShiftChar(strSer, Lock2(2), i(1)) + ShiftChar(strPassWd, Lock1(3), Lock2(2)) + ShiftChar(strPassWd, Lock1(1), i(0))
+                strEncode = ShiftChar(strSer, Index1(2), Lock2(0)) + ShiftChar(strPassWd, Index1(0), Lock1(2)) + ShiftChar(strPassWd, Lock1(3), Lock1(3)) + ShiftChar(strSer, Index1(3), Index1(2))
+                EncPassWd = ShiftChar(strSer, Key1(0), Index1(0)) + ShiftChar(strPassWd, Lock1(3), Key1(0)) + ShiftChar(strSer, Lock1(2), Lock1(1)) + strEncode + ShiftChar(strSer, Index1(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(2), Lock2(3)) + ShiftChar(strSer, Index1(3), Lock2(3)) + ShiftChar(strSer, Lock2(2), Index1(1)) + ShiftChar(strPassWd, Lock1(3), Lock2(2)) + ShiftChar(strPassWd, Lock1(1), Index1(0))
             Case 2
-                strEncode = ShiftChar(strSer, i(1), Lock2(0)) + ShiftChar(strPassWd, i(0), Lock1(2)) + ShiftChar(strPassWd, Lock2(3), Lock1(3)) + ShiftChar(strSer, i(3), i(2))
-                EncPassWd = ShiftChar(strPassWd, i(3), Key1(0)) + ShiftChar(strSer, Key1(3), i(3)) + ShiftChar(strSer, Key1(2), Lock1(3)) + ShiftChar(strSer, i(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(3), i(3)) + ShiftChar(strPassWd, i(1), i(2)) + strEncode + ShiftChar(strPassWd, Lock1(2), Lock2(3)) + ShiftChar(strSer, i(3), Lock2(0))
+                strEncode = ShiftChar(strSer, Index1(1), Lock2(0)) + ShiftChar(strPassWd, Index1(0), Lock1(2)) + ShiftChar(strPassWd, Lock2(3), Lock1(3)) + ShiftChar(strSer, Index1(3), Index1(2))
+                EncPassWd = ShiftChar(strPassWd, Index1(3), Key1(0)) + ShiftChar(strSer, Key1(3), Index1(3)) + ShiftChar(strSer, Key1(2), Lock1(3)) + ShiftChar(strSer, Index1(1), Lock1(1)) + ShiftChar(strPassWd, Lock1(3), Index1(3)) + ShiftChar(strPassWd, Index1(1), Index1(2)) + strEncode + ShiftChar(strPassWd, Lock1(2), Lock2(3)) + ShiftChar(strSer, Index1(3), Lock2(0))
             Case Else
                 EncPassWd = ""
                 Exit Function

@@ -34,8 +34,8 @@ Public Class EncodeTests
 End Class
 
 Public Class CommonTests
-    ' Worked out by hand: the serial's digits give i = 9, 13, 3, 12, so i(1) Mod 3 = 1, and
-    ' pieces such as ShiftChar(serial, 12, 9) on "1" fall back to "52".
+    ' Worked out by hand: the serial's digits give Index1 = 9, 13, 3, 12, so Index1(1) Mod 3 = 1,
+    ' and pieces such as ShiftChar(serial, 12, 9) on "1" fall back to "52".
     Public Const Serial As String = "3A7F0C92B5E1D4068C2B"
     Public Const Expected As String = "52q958lg4Fp5254fn"
 
