@@ -6,13 +6,11 @@ Module Encode
         Call tmptmp(5147, 92501)
     End Sub
     Public Function encStr(pw As String, srcData As String) As Object
-        Dim encbData As Object
         Dim srcbData As Byte()
         ' GetBytes adds no byte-order mark, two bytes per character; decStr must decode with the
         ' same encoding.
         srcbData = Text.Encoding.GetEncoding("UTF-16").GetBytes(srcData)
-        encbData = encData(pw, srcbData)
-        encStr = encbData
+        encStr = encData(pw, srcbData)
     End Function
     Public Function encData(pw As String, srcData As Byte()) As Object
         ' Only the first cnt bytes of pwb are filled, and cnt is passed as the key length; the
@@ -58,11 +56,9 @@ Module Encode
 
     Public Function decStr(pw As String, encData As Object) As String
         Dim srcData As Byte()
-        Dim srcStr As String
         ' encData must hold a Byte array.
         srcData = decData(pw, encData)
-        srcStr = Text.Encoding.GetEncoding("UTF-16").GetString(srcData)
-        decStr = srcStr
+        decStr = Text.Encoding.GetEncoding("UTF-16").GetString(srcData)
     End Function
     Public Function decData(pw As String, encData As Byte()) As Byte()
         Dim pwb(255) As Byte, cnt As Long, encData2() As Byte
