@@ -30,7 +30,7 @@ Public Class frmMain
 
             Dim folderSrc As String, fs As Object
             fs = CreateObject("Scripting.FileSystemObject")
-            folderSrc = Path.Combine(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location))
+            folderSrc = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
 
             ' False keeps files already in HOME_PATH.
             fs.CopyFolder(folderSrc + "\LiveTrimViewer", PathInfo.HOME_PATH, False)
