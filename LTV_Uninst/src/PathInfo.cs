@@ -1,7 +1,7 @@
 namespace LTV_Uninst
 {
 	/// <summary>
-	/// The per-user folders of the viewer, the same as 002_LTVStart's PathInfo.
+	/// The per-user folders of the viewer, the same as LTV_Start's PathInfo.
 	/// </summary>
 	static class PathInfo
 	{

@@ -1,7 +1,7 @@
 namespace LTV_Uninst
 {
 	/// <summary>
-	/// The uninstaller's main form: removes the per-user copy of the viewer that 002_LTVStart
+	/// The uninstaller's main form: removes the per-user copy of the viewer that LTV_Start
 	/// makes on first start, then closes.
 	/// </summary>
 	class frmUninst : System.Windows.Forms.Form
